@@ -1,0 +1,96 @@
+Option Explicit On
+Imports System.Net
+Imports System.Net.Sockets
+
+Module Firmware_Download
+    ' downloads selected firmware version on the download button
+    Public Sub downloadFirmware()
+        Try
+            ' ready the progressbar
+            frmMain.tsProgressBar.Increment(0)
+            frmMain.tsProgressBar.Minimum = 0
+            frmMain.tsProgressBar.Maximum = 100
+            frmMain.tsProgressBar.Value = 0
+
+            ' connect to the download events
+            AddHandler web.DownloadDataCompleted, AddressOf firmwareDownloadComplete
+            AddHandler web.DownloadProgressChanged, AddressOf firmwareDownloadProgress
+
+            ' downloads the firmware from the web
+            Try
+                frmMain.tmrDownloadTimeout.Enabled = True               ' enable the timeout timer
+                Dim downloadUri = serverData(CInt(frmMain.dgvFirmware.CurrentRow.Cells("ServerDataIndex").Value)).firmwareLink
+                web.DownloadDataAsync(downloadUri) ' download the newer version
+
+            Catch
+                MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
+                frmMain.toggleControls(True)
+            End Try
+        Catch ex As Exception
+            debugGenerateOutput("downloadFirmware :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace)
+        Finally
+            If debug = 1 Then
+                debugGenerateOutput(vbNewLine & vbNewLine & "Start downloadFirmware debug")
+                debugGenerateOutput(vbTab & "Target web address: " & serverData(CInt(frmMain.dgvFirmware.CurrentRow.Cells("ServerDataIndex").Value)).firmwareLink.ToString)
+                debugGenerateOutput("End downloadFirmware debug")
+            End If
+        End Try
+    End Sub
+
+    ' file download completed upon success or failure
+    Private Sub firmwareDownloadComplete(ByVal sender As Object, ByVal e As DownloadDataCompletedEventArgs)
+        Try
+            ' publish download data resulting in newest downloaded firmware file
+            If e.Cancelled = False Then
+                Dim file As Byte() = e.Result
+                System.IO.File.WriteAllBytes(optionsFolderpath & "/" & frmMain.dgvFirmware.CurrentRow.Cells("DriverVersion").Value & " firmware.exe", file)
+            End If
+
+            ' disable the timeout timer
+            frmMain.tmrDownloadTimeout.Enabled = False
+
+            ' reset download related vars
+            downloadTick = 0
+            downloadTickPrev = 0
+            downloadStrike = 0
+
+            ' disconnect to the download events
+            RemoveHandler web.DownloadProgressChanged, AddressOf firmwareDownloadProgress
+            RemoveHandler web.DownloadDataCompleted, AddressOf firmwareDownloadComplete
+
+            ' run the update process with the download file
+            If e.Cancelled = False Then
+                frmMain.updateFirmware()
+            End If
+        Catch ex As Exception
+            debugGenerateOutput("downloadComplete :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace & vbNewLine & e.Error.Message)
+        Finally
+            If debug = 1 Then
+                debugGenerateOutput(vbNewLine & vbNewLine & "Start downloadComplete debug")
+                debugGenerateOutput(vbTab & "Download cancelled?: " & e.Cancelled)
+                debugGenerateOutput("End downloadComplete debug")
+            End If
+        End Try
+    End Sub
+
+    ' updates firmware download progress on the progress bar
+    Private Sub firmwareDownloadProgress(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs)
+        Try
+            downloadTick += +1
+            frmMain.tsProgressBar.Maximum = e.TotalBytesToReceive
+            frmMain.tsProgressBar.Value = e.BytesReceived
+            frmMain.tsProgressLbl.Text = Format((e.BytesReceived / e.TotalBytesToReceive) * 100, "#.00") & "%"
+        Catch ex As Exception
+            debugGenerateOutput("downloadProgress :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace)
+        Finally
+            If debug = 1 Then
+                debugGenerateOutput(vbNewLine & vbNewLine & "Start downloadProgress debug")
+                debugGenerateOutput(vbTab & "Download tick: " & downloadTick)
+                debugGenerateOutput(vbTab & "Download progress: " & e.ProgressPercentage)
+                debugGenerateOutput(vbTab & "Total data: " & frmMain.tsProgressBar.Maximum)
+                debugGenerateOutput(vbTab & "Current data: " & frmMain.tsProgressBar.Value)
+                debugGenerateOutput("End downloadProgress debug")
+            End If
+        End Try
+    End Sub
+End Module
