@@ -15,7 +15,7 @@ Module Debugger
         Catch ex As Exception
             ' If writing fails, DebugEnabled is set to 0 in the options file.
             MsgBox(Translator.Translate("Unable to write to log file! - will disable debug mode", translations) & vbCrLf & vbCrLf & ex.Message() & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, Translator.Translate("Error", translations))
-            Options_File_Managment.setOption(optionsFolderpath & optionsFilepath, "DebugEnabled", 0)
+            Options_File_Managment.setOption(optionsFilepath, "DebugEnabled", 0)
 
         End Try
 

@@ -8,14 +8,14 @@ Module File_IO
 
     ' load icons for context menu from "\Icons\" subdirectory
     Public Sub loadIcons()
-        frmMain.ContextMenuStrip1.Items("toolUserGuide").Image = Image.FromFile(Application.StartupPath & "\Icons\User Guide.png")
-        frmMain.ContextMenuStrip1.Items("toolRegisterPrinter").Image = Image.FromFile(Application.StartupPath & "\Icons\Register a Printer.png")
-        frmMain.ContextMenuStrip1.Items("toolCheckUpdate").Image = Image.FromFile(Application.StartupPath & "\Icons\Check for Updates.png")
-        frmMain.ContextMenuStrip1.Items("RunOnStartupToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "\Icons\Run at Startup.png")
-        frmMain.ContextMenuStrip1.Items("TimedUpdatesToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "\Icons\Timed Updates.png")
-        frmMain.ContextMenuStrip1.Items("ExitToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "\Icons\Exit.png")
-        frmMain.SetUpdateIntervalToolStripMenuItem.Owner.Items("SetUpdateIntervalToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "\Icons\Update Timing Options.png")
-        frmMain.ToolStripDummy1.Owner.Items("ToolStripDummy1").Image = Image.FromFile(Application.StartupPath & "\Icons\Tick.png")
+        frmMain.ContextMenuStrip1.Items("toolUserGuide").Image = Image.FromFile(Application.StartupPath & "/Icons/User Guide.png")
+        frmMain.ContextMenuStrip1.Items("toolRegisterPrinter").Image = Image.FromFile(Application.StartupPath & "/Icons/Register a Printer.png")
+        frmMain.ContextMenuStrip1.Items("toolCheckUpdate").Image = Image.FromFile(Application.StartupPath & "/Icons/Check for Updates.png")
+        frmMain.ContextMenuStrip1.Items("RunOnStartupToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "/Icons/Run at Startup.png")
+        frmMain.ContextMenuStrip1.Items("TimedUpdatesToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "/Icons/Timed Updates.png")
+        frmMain.ContextMenuStrip1.Items("ExitToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "/Icons/Exit.png")
+        frmMain.SetUpdateIntervalToolStripMenuItem.Owner.Items("SetUpdateIntervalToolStripMenuItem").Image = Image.FromFile(Application.StartupPath & "/Icons/Update Timing Options.png")
+        frmMain.ToolStripDummy1.Owner.Items("ToolStripDummy1").Image = Image.FromFile(Application.StartupPath & "/Icons/Tick.png")
     End Sub
 
     ' makes a temporary file in the options folderpath named "printer.txt" and saves the printer name instance.

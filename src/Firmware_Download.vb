@@ -19,6 +19,7 @@ Module Firmware_Download
             ' downloads the firmware from the web
             Try
                 frmMain.tmrDownloadTimeout.Enabled = True               ' enable the timeout timer
+                frmMain.toggleControls(False)                           ' turn off the update buttons
                 Dim downloadUri = serverData(CInt(frmMain.dgvFirmware.CurrentRow.Cells("ServerDataIndex").Value)).firmwareLink
                 web.DownloadDataAsync(downloadUri) ' download the newer version
 

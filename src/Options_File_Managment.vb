@@ -47,12 +47,14 @@ Module Options_File_Managment
             ' appended as a name line and a value line.
             If bal = True Then 'If the option is already set
                 optionsStreamWriter = New System.IO.StreamWriter(filepath) 'Create a new StreamWriter and overwrite the original
+                optionsStreamWriter.NewLine = vbNewLine 'End lines as Split expects them
                 For Each line As String In lineArr 'Loop through an array of lines
                     optionsStreamWriter.WriteLine(line) 'Write them to the file
                 Next
                 optionsStreamWriter.Close() 'Close the StreamWriter
             Else 'If the option hasn't been set yet
                 optionsStreamWriter = System.IO.File.AppendText(filepath) 'Create a streamwriter to add data to the file
+                optionsStreamWriter.NewLine = vbNewLine 'End lines as Split expects them
                 optionsStreamWriter.WriteLine("[" & optionName & "]") 'Write the option name
                 optionsStreamWriter.WriteLine(optionValue) 'Write the option value
                 optionsStreamWriter.Close() 'Close the StreamWriter
@@ -193,6 +195,7 @@ Module Options_File_Managment
         ElseIf optionString.Substring(0, 1) = "=" Then 'Due to an error in the build, the date is preceeded with an '=' sometimes
             optionString = optionString.Substring(1, optionString.Length - 1) 'Remove the first character of the string
             setOption(optionsFilepath, "UpdateDate", optionString) 'Rewrite the value without the '='
+            updateDate = optionString
         Else
             updateDate = optionString
         End If
@@ -222,6 +225,16 @@ Module Options_File_Managment
         'UserGuide URL
         If getOption(optionsFilepath, "UserGuideLink") = "" Then
             setOption(optionsFilepath, "UserGuideLink", "http://www.vendor.example/support/technical-support/?R=0&L=&id=&lang=1&printerID=ns&supportOption=ns")
+        End If
+
+        '---------------------------------------------------------------------
+
+        'Server Data URL
+        optionString = getOption(optionsFilepath, "ServerDataURL")
+        If optionString = "" Then
+            setOption(optionsFilepath, "ServerDataURL", serverDataURL)
+        Else
+            serverDataURL = optionString
         End If
 
         '---------------------------------------------------------------------
