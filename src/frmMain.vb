@@ -268,7 +268,11 @@ Public Class frmMain
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
-        NotifyIcon1.Visible = False
         Application.Exit()
+    End Sub
+
+    ' the tray icon goes with the program, however it ends
+    Private Sub frmMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        NotifyIcon1.Dispose()
     End Sub
 End Class
