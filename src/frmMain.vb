@@ -272,7 +272,7 @@ Public Class frmMain
     End Sub
 
     ' the tray icon goes with the program, however it ends
-    Private Sub frmMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        NotifyIcon1.Dispose()
+    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        NotifyIcon1.Visible = False
     End Sub
 End Class
