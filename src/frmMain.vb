@@ -152,8 +152,8 @@ Public Class frmMain
 
         If downloadStrike >= 3 Then
             tmrDownloadTimeout.Enabled = False
-            web.CancelAsync()
             showConnectionFailed()
+            web.CancelAsync()
             toggleControls(True)
         End If
     End Sub
