@@ -155,10 +155,10 @@ Public Class Translator
 
         ReDim languagearray(builderarray.Count)
 
-        ' The section ends at the first line whose second character is "-", such as "--------".
-        While builderarray(counter).Substring(1, 1) <> "-"
+        ' The section ends at the "--------" line, or at the end of the file.
+        While counter <= builderarray.GetUpperBound(0) AndAlso builderarray(counter) <> "--------"
 
-            linecoms = builderarray(counter).Substring(0, 1)
+            linecoms = Left(builderarray(counter), 1)
 
             languagearray(position) = builderarray(counter)
 
@@ -225,9 +225,9 @@ Public Class Translator
 
         ReDim languagearray(builderarray.Count)
 
-        While builderarray(counter).Substring(1, 1) <> "-"
+        While counter <= builderarray.GetUpperBound(0) AndAlso builderarray(counter) <> "--------"
 
-            linecoms = builderarray(counter).Substring(0, 1)
+            linecoms = Left(builderarray(counter), 1)
 
             languagearray(position) = builderarray(counter)
 

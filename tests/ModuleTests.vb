@@ -44,6 +44,20 @@ Public Class ModuleTests
                 Translator.Translate(form, {"[Test]", "Update Driver~Treiber aktualisieren", "--------"})
                 Assert.Equal("Treiber aktualisieren", button.Text)
                 Assert.Equal("Update Driver", inner.Text)
+
+                'a section may hold hyphenated words and blank lines, and a language may have no section
+                Dim dictionary As String = Application.StartupPath & "/language.ini", shipped As String = File.ReadAllText(dictionary)
+                File.AppendAllText(dictionary, vbCrLf & "[Test]" & vbCrLf & "E-mail~Courriel" & vbCrLf & vbCrLf & "Launch~Lancer" & vbCrLf & "--------" & vbCrLf)
+                Try
+                    Assert.Equal("Lancer", Translator.TranslateFromFile("Launch", "Test"))
+                    button.Text = "Launch"
+                    Translator.TranslateFromFile(form, "Test")
+                    Assert.Equal("Lancer", button.Text)
+                    Translator.TranslateFromFile(form, "Klingon")
+                    Assert.Equal("Lancer", button.Text)
+                Finally
+                    File.WriteAllText(dictionary, shipped)
+                End Try
             End Sub)
     End Sub
 
