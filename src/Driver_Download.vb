@@ -26,6 +26,8 @@ Module Driver_Download
             Catch
                 MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
                 frmMain.toggleControls(True)
+                RemoveHandler web.DownloadProgressChanged, AddressOf driverDownloadProgress
+                RemoveHandler web.DownloadDataCompleted, AddressOf driverDownloadComplete
             End Try
         Catch ex As Exception
             debugGenerateOutput("cmdDriverUpdate_Click :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace)
@@ -39,7 +41,7 @@ Module Driver_Download
     Private Sub driverDownloadComplete(ByVal sender As Object, ByVal e As DownloadDataCompletedEventArgs)
         Try
             ' publish download data resulting in newest downloaded driver file and place it in Optionfolderpath
-            If e.Cancelled = False Then
+            If e.Cancelled = False And e.Error Is Nothing Then
                 Dim file As Byte() = e.Result
                 System.IO.File.WriteAllBytes(optionsFolderpath & "\" & frmMain.dgvDrivers.CurrentRow.Cells(2).Value & " driver.exe", file)
             End If
@@ -57,7 +59,7 @@ Module Driver_Download
             RemoveHandler web.DownloadDataCompleted, AddressOf driverDownloadComplete
 
             ' run the update process with the download file
-            If e.Cancelled = False Then
+            If e.Cancelled = False And e.Error Is Nothing Then
                 Dim driverUpdate As String = optionsFolderpath & "\" & frmMain.dgvDrivers.CurrentRow.Cells(2).Value & " driver.exe"
 
                 ' start the new process
@@ -79,6 +81,10 @@ Module Driver_Download
 
                 ' enable the timer to watch the state of the running update process
                 frmMain.tmrDriverUpdateStatusSync.Enabled = True
+            ElseIf e.Cancelled = False Then
+                ' the download failed, so report it and turn the update buttons back on
+                frmMain.showConnectionFailed()
+                frmMain.toggleControls(True)
             End If
         Catch ex As Exception
             debugGenerateOutput("driverDownloadComplete :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace)

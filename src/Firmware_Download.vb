@@ -26,6 +26,8 @@ Module Firmware_Download
             Catch
                 MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
                 frmMain.toggleControls(True)
+                RemoveHandler web.DownloadProgressChanged, AddressOf firmwareDownloadProgress
+                RemoveHandler web.DownloadDataCompleted, AddressOf firmwareDownloadComplete
             End Try
         Catch ex As Exception
             debugGenerateOutput("downloadFirmware :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace)
@@ -42,7 +44,7 @@ Module Firmware_Download
     Private Sub firmwareDownloadComplete(ByVal sender As Object, ByVal e As DownloadDataCompletedEventArgs)
         Try
             ' publish download data resulting in newest downloaded firmware file
-            If e.Cancelled = False Then
+            If e.Cancelled = False And e.Error Is Nothing Then
                 Dim file As Byte() = e.Result
                 System.IO.File.WriteAllBytes(optionsFolderpath & "/" & frmMain.dgvFirmware.CurrentRow.Cells("DriverVersion").Value & " firmware.exe", file)
             End If
@@ -60,11 +62,15 @@ Module Firmware_Download
             RemoveHandler web.DownloadDataCompleted, AddressOf firmwareDownloadComplete
 
             ' run the update process with the download file
-            If e.Cancelled = False Then
+            If e.Cancelled = False And e.Error Is Nothing Then
                 frmMain.updateFirmware()
+            ElseIf e.Cancelled = False Then
+                ' the download failed, so report it and turn the update buttons back on
+                frmMain.showConnectionFailed()
+                frmMain.toggleControls(True)
             End If
         Catch ex As Exception
-            debugGenerateOutput("downloadComplete :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace & vbNewLine & e.Error.Message)
+            debugGenerateOutput("downloadComplete :: " & ex.Message & vbNewLine & "-STACK TRACE-" & vbNewLine & ex.StackTrace & vbNewLine & If(e.Error IsNot Nothing, e.Error.Message, ""))
         Finally
             If debug = 1 Then
                 debugGenerateOutput(vbNewLine & vbNewLine & "Start downloadComplete debug")

@@ -81,7 +81,7 @@ Public Class frmMain
         serverData = products.ToArray
     End Sub
 
-    Private Sub showConnectionFailed()
+    Public Sub showConnectionFailed()
         MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
     End Sub
 

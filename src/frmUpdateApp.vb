@@ -50,6 +50,8 @@ Public Class frmUpdateApp
                        Translate("Connection Failed", translations))
 
                 'close driver update form
+                RemoveHandler web.DownloadProgressChanged, AddressOf appDownloadProgress
+                RemoveHandler web.DownloadDataCompleted, AddressOf appDownloadComplete
                 Me.Close()
             End Try
         Catch ex As Exception
@@ -64,7 +66,7 @@ Public Class frmUpdateApp
     Private Sub appDownloadComplete(sender As Object, e As DownloadDataCompletedEventArgs)
         Try
             'check if the download wasnt cancelled any other way, save file, execute it
-            If Not e.Cancelled Then
+            If Not e.Cancelled And e.Error Is Nothing Then
                 Dim DataBuffer() As Byte = e.Result
                 System.IO.File.WriteAllBytes(optionsFolderpath & "\SolsaTix_installer.exe", DataBuffer)
             End If
@@ -80,7 +82,7 @@ Public Class frmUpdateApp
             RemoveHandler web.DownloadDataCompleted, AddressOf appDownloadComplete
 
             'check if the download wasnt cancelled any other way, save file, execute it
-            If Not e.Cancelled Then
+            If Not e.Cancelled And e.Error Is Nothing Then
                 'set mouse cursor to waiting
                 Cursor = Cursors.WaitCursor
 
@@ -107,6 +109,9 @@ Public Class frmUpdateApp
 
                 'close this app
                 Application.Exit()
+            ElseIf Not e.Cancelled Then
+                'the download failed, so report it
+                frmMain.showConnectionFailed()
             End If
 
             'download completed or cancelled, clean up form

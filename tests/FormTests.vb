@@ -91,6 +91,27 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub FailedDownloadsSayConnectionFailedAndEndTheirUpdate()
+        Run(Sub()
+                Start()
+                Main.checkForUpdates()
+                Dim missing As New Uri("http://127.0.0.1:8731/missing.exe")
+                Messages.Clear()
+                SelectRow(Main.dgvDrivers, "card printer a100").Cells(0).Value = missing
+                Main.cmdDriverUpdate.PerformClick()
+                Assert.True(WaitFor(Function() Main.cmdDriverUpdate.Enabled, 10))
+                serverData(CInt(SelectRow(Main.dgvFirmware, "card printer b200").Cells("ServerDataIndex").Value)).firmwareLink = missing
+                Main.cmdFirmwareUpdate.PerformClick()
+                Assert.True(WaitFor(Function() Main.cmdFirmwareUpdate.Enabled, 10))
+                ServerAppData.downloadLink = missing
+                SolsaTix.My.MyProject.Forms.frmUpdateApp.Show()
+                Assert.True(WaitFor(Function() Not Application.OpenForms.OfType(Of frmUpdateApp).Any, 10))
+                Assert.Equal({"Connection Failed", "Connection Failed", "Connection Failed"}, Messages)
+                Assert.False(Main.tmrDownloadTimeout.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub GuideAndRegistrationLinksOpenInTheRegisteredBrowser()
         Run(Sub()
                 Start()
