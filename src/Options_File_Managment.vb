@@ -10,7 +10,7 @@ Module Options_File_Managment
         ' Byte, a file of more than 255 lines overflows it, and the Catch then logs the error and
         ' leaves the file unchanged.
         Dim counter As Byte = 1
-        Dim bal As Boolean = False 'Boolean
+        Dim optionFound As Boolean = False 'Boolean
         Dim lineArr As String() 'String Array
         Try
             'If the options file doesn't exist, create it
@@ -38,14 +38,14 @@ Module Options_File_Managment
                 ' happens to contain it. Each match overwrites the line after it.
                 If line.Contains("[" & optionName & "]") Then 'If a line contains an option
                     lineArr(counter) = optionValue 'Change the following line to the desired optionValue
-                    bal = True 'Mark the option as already set
+                    optionFound = True 'Mark the option as already set
                 End If
                 counter += 1 'Increment Counter
             Next
             Dim optionsStreamWriter As System.IO.StreamWriter 'Create a new StreamWriter
             ' An existing option causes the whole file to be rewritten, while a new option is
             ' appended as a name line and a value line.
-            If bal = True Then 'If the option is already set
+            If optionFound = True Then 'If the option is already set
                 optionsStreamWriter = New System.IO.StreamWriter(filepath) 'Create a new StreamWriter and overwrite the original
                 optionsStreamWriter.NewLine = vbNewLine 'End lines as Split expects them
                 For Each line As String In lineArr 'Loop through an array of lines
@@ -81,7 +81,7 @@ Module Options_File_Managment
         Dim counter As Byte = 1
         Dim lineArr As String()
         Dim sr As System.IO.StreamReader
-        Dim bal As Boolean = False
+        Dim optionFound As Boolean = False
         Dim optionValue As String = ""
 
         Try
@@ -102,11 +102,11 @@ Module Options_File_Managment
                 ' If several lines match, the last match wins.
                 If line.Contains("[" & optionName & "]") Then 'If a line contains the desired option
                     optionValue = lineArr(counter) 'Save the next line which contains the option value into the option
-                    bal = True 'Mark that the option was found
+                    optionFound = True 'Mark that the option was found
                 End If
                 counter += 1 'Increment the counter
             Next
-            If bal = False Then 'If the option wasn't found
+            If optionFound = False Then 'If the option wasn't found
                 optionValue = "" 'return an empty string
             End If
             Return optionValue
