@@ -93,23 +93,23 @@ Module Data_Functions
         Dim lengthOfString As Byte = Len(version)
         Dim returnNumber As String = ""
         Dim values() As Char = "".ToCharArray
-        Dim certainCounter As Integer = 0
-        Dim certainChar As Char
+        Dim rejectedCounter As Integer = 0
+        Dim versionChar As Char
         Try
             ' In VB an empty string equals Nothing, so both skip the loop and return "".
             If version <> Nothing Then
                 values = version.ToCharArray
-                For Each certainChar In values
-                    If IsNumeric(certainChar) Or CType(certainChar, String) = "." Then
-                        returnNumber = returnNumber & certainChar
+                For Each versionChar In values
+                    If IsNumeric(versionChar) Or versionChar = "."c Then
+                        returnNumber = returnNumber & versionChar
                     Else
-                        certainCounter = certainCounter + 1
+                        rejectedCounter = rejectedCounter + 1
                     End If
 
                     ' Reading stops at the third non-numeric, non-dot character. For example,
                     ' "v1.2 beta" yields "1.2", because v, the space and b are the three rejected
                     ' characters.
-                    If certainCounter = 3 Then
+                    If rejectedCounter = 3 Then
                         Return returnNumber
 
                     End If
