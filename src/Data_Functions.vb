@@ -10,8 +10,6 @@ Module Data_Functions
     Public Function connectionCheck(ByVal printer As String)
         Dim regLoc As RegistryKey
         Dim temp As Short = 0
-        Dim offline As Byte = 0
-        Dim curRegPath As String = ""
 
         Try
             regLoc = Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Print\Printers\" & printer, RegistryKeyPermissionCheck.ReadSubTree)
@@ -44,8 +42,6 @@ Module Data_Functions
     Public Function spoolingCheck(ByVal printer As String)
         Dim regLoc As RegistryKey
         Dim temp As Short = 0
-        Dim spooling As Byte = 0
-        Dim curRegPath As String = ""
 
         Try
             regLoc = Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Print\Printers\" & printer, RegistryKeyPermissionCheck.ReadSubTree)
@@ -68,8 +64,6 @@ Module Data_Functions
     Public Function getPort(ByVal printer As String)
         Dim regLoc As RegistryKey
         Dim temp As String = ""
-        Dim offline As Byte = 0
-        Dim curRegPath As String = ""
 
         Try
             regLoc = Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Print\Printers\" & printer, RegistryKeyPermissionCheck.ReadSubTree)

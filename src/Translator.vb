@@ -132,7 +132,6 @@ Public Class Translator
         Dim position As Integer = 0
         Dim translated(1) As String
         Dim commands As Control
-        Dim linecoms As String
         Dim languagearray() As String
         Dim word As String
 
@@ -157,8 +156,6 @@ Public Class Translator
 
         ' The section ends at the "--------" line, or at the end of the file.
         While counter <= builderarray.GetUpperBound(0) AndAlso builderarray(counter) <> "--------"
-
-            linecoms = Left(builderarray(counter), 1)
 
             languagearray(position) = builderarray(counter)
 
@@ -204,7 +201,6 @@ Public Class Translator
         Dim builderarray() As String
         Dim position As Integer = 0
         Dim translated(1) As String
-        Dim linecoms As String
         Dim languagearray() As String
 
         builderarray = Nothing
@@ -226,8 +222,6 @@ Public Class Translator
         ReDim languagearray(builderarray.Count)
 
         While counter <= builderarray.GetUpperBound(0) AndAlso builderarray(counter) <> "--------"
-
-            linecoms = Left(builderarray(counter), 1)
 
             languagearray(position) = builderarray(counter)
 
