@@ -100,7 +100,7 @@ Module Driver_Download
     ' updates driver download progress
     Private Sub driverDownloadProgress(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs)
         Try
-            downloadTick += +1
+            downloadTick += 1
             Trace.WriteLine("download strike: " & downloadStrike & " | download tick: " & downloadTick & " | total bytes: " & e.TotalBytesToReceive & " | bytes recieved: " & e.BytesReceived)
             frmMain.tsProgressBar.Maximum = e.TotalBytesToReceive
             frmMain.tsProgressBar.Value = e.BytesReceived

@@ -83,7 +83,7 @@ Module Firmware_Download
     ' updates firmware download progress on the progress bar
     Private Sub firmwareDownloadProgress(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs)
         Try
-            downloadTick += +1
+            downloadTick += 1
             frmMain.tsProgressBar.Maximum = e.TotalBytesToReceive
             frmMain.tsProgressBar.Value = e.BytesReceived
             frmMain.tsProgressLbl.Text = Format((e.BytesReceived / e.TotalBytesToReceive) * 100, "#.00") & "%"

@@ -73,9 +73,9 @@ Public Class frmUpdateApp
 
             'download completed, disable timeout timer and reset ticker
             frmMain.tmrDownloadTimeout.Enabled = False
-            downloadTick = Nothing
-            downloadTickPrev = Nothing
-            downloadStrike = Nothing
+            downloadTick = 0
+            downloadTickPrev = 0
+            downloadStrike = 0
 
             'download completed, go back to event based download so download process doesnt hang the app
             RemoveHandler web.DownloadProgressChanged, AddressOf appDownloadProgress
@@ -131,7 +131,7 @@ Public Class frmUpdateApp
     Private Sub appDownloadProgress(sender As Object, e As DownloadProgressChangedEventArgs)
         Try
             'set the downloadtick
-            downloadTick += 1S
+            downloadTick += 1
 
             'trace
             Trace.WriteLine("download strike: " & downloadStrike & " | download tick: " & downloadTick & " | total bytes: " & e.TotalBytesToReceive & " | bytes recieved: " & e.BytesReceived)
