@@ -42,8 +42,7 @@ Module Driver_Download
         Try
             ' publish download data resulting in newest downloaded driver file and place it in Optionfolderpath
             If e.Cancelled = False And e.Error Is Nothing Then
-                Dim file As Byte() = e.Result
-                System.IO.File.WriteAllBytes(optionsFolderpath & "\" & frmMain.dgvDrivers.CurrentRow.Cells(2).Value & " driver.exe", file)
+                System.IO.File.WriteAllBytes(optionsFolderpath & "\" & frmMain.dgvDrivers.CurrentRow.Cells(2).Value & " driver.exe", e.Result)
             End If
 
             ' disable the timeout timer

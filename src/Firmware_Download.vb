@@ -20,8 +20,7 @@ Module Firmware_Download
             Try
                 frmMain.tmrDownloadTimeout.Enabled = True               ' enable the timeout timer
                 frmMain.toggleControls(False)                           ' turn off the update buttons
-                Dim downloadUri = serverData(CInt(frmMain.dgvFirmware.CurrentRow.Cells("ServerDataIndex").Value)).firmwareLink
-                web.DownloadDataAsync(downloadUri) ' download the newer version
+                web.DownloadDataAsync(serverData(CInt(frmMain.dgvFirmware.CurrentRow.Cells("ServerDataIndex").Value)).firmwareLink) ' download the newer version
 
             Catch
                 MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
@@ -45,8 +44,7 @@ Module Firmware_Download
         Try
             ' publish download data resulting in newest downloaded firmware file
             If e.Cancelled = False And e.Error Is Nothing Then
-                Dim file As Byte() = e.Result
-                System.IO.File.WriteAllBytes(optionsFolderpath & "/" & frmMain.dgvFirmware.CurrentRow.Cells("DriverVersion").Value & " firmware.exe", file)
+                System.IO.File.WriteAllBytes(optionsFolderpath & "/" & frmMain.dgvFirmware.CurrentRow.Cells("DriverVersion").Value & " firmware.exe", e.Result)
             End If
 
             ' disable the timeout timer

@@ -38,8 +38,7 @@ Public Class frmUpdateApp
                 'start download timeout timer
                 frmMain.tmrDownloadTimeout.Enabled = True
 
-                Dim uriAddress As Uri = ServerAppData.downloadLink
-                web.DownloadDataAsync(uriAddress)
+                web.DownloadDataAsync(ServerAppData.downloadLink)
 
             Catch
                 'driver download failed due to connection failure
@@ -67,8 +66,7 @@ Public Class frmUpdateApp
         Try
             'check if the download wasnt cancelled any other way, save file, execute it
             If Not e.Cancelled And e.Error Is Nothing Then
-                Dim DataBuffer() As Byte = e.Result
-                System.IO.File.WriteAllBytes(optionsFolderpath & "\SolsaTix_installer.exe", DataBuffer)
+                System.IO.File.WriteAllBytes(optionsFolderpath & "\SolsaTix_installer.exe", e.Result)
             End If
 
             'download completed, disable timeout timer and reset ticker
