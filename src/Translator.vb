@@ -12,8 +12,8 @@ Public Class Translator
         ' read back unchanged.
         Dim stream As New IO.StreamReader(Application.StartupPath & "\language.ini", System.Text.Encoding.UTF7)
 
-        Dim length As Integer = 0
-        Dim totallength As Integer = 0
+        Dim counter As Integer = 0
+        Dim position As Integer = 0
         Dim readstring As String = stream.ReadToEnd
         ' Lines are split on CR LF only, so a file with bare LF endings arrives as one single
         ' line.
@@ -25,33 +25,33 @@ Public Class Translator
         ' Indices 0 to 512 give 513 slots, the most lines one section can fill here.
         ReDim translations(512)
 
-        ' This leaves length on the index of the section header. If no header matches, length
+        ' This leaves counter on the index of the section header. If no header matches, counter
         ' equals the line count and the loop below copies nothing.
         For Each intstring As String In builderarray
             If intstring.Contains("[" & languageoption & "]") Then
                 Exit For
             End If
-            length += 1
+            counter += 1
         Next
 
-        While length <= builderarray.GetUpperBound(0)
+        While counter <= builderarray.GetUpperBound(0)
 
-            readline = builderarray(length)
+            readline = builderarray(counter)
 
             If readline = "--------" Then
-                translations(totallength) = builderarray(length)
-                ' This trims the array to totallength + 1 entries, keeping the separator as the
+                translations(position) = builderarray(counter)
+                ' This trims the array to position + 1 entries, keeping the separator as the
                 ' last one. Without a separator the array stays at 513 slots, with the unused ones
                 ' left as Nothing.
-                ReDim Preserve translations(totallength)
+                ReDim Preserve translations(position)
                 Exit While
             Else
                 ' The header line itself is copied first, into slot 0.
-                translations(totallength) = builderarray(length)
-                totallength += 1
+                translations(position) = builderarray(counter)
+                position += 1
             End If
 
-            length += 1
+            counter += 1
         End While
     End Sub
 
