@@ -24,7 +24,7 @@ Module Driver_Download
                 web.DownloadDataAsync(CType(frmMain.dgvDrivers.CurrentRow.Cells(0).Value, Uri)) ' download the newer version
 
             Catch
-                MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
+                frmMain.showConnectionFailed()
                 frmMain.toggleControls(True)
                 RemoveHandler web.DownloadProgressChanged, AddressOf driverDownloadProgress
                 RemoveHandler web.DownloadDataCompleted, AddressOf driverDownloadComplete

@@ -23,7 +23,7 @@ Module Firmware_Download
                 web.DownloadDataAsync(serverData(CInt(frmMain.dgvFirmware.CurrentRow.Cells("ServerDataIndex").Value)).firmwareLink) ' download the newer version
 
             Catch
-                MsgBox(Translator.Translate("Connection Failed:", translations) & vbNewLine & vbNewLine & Translator.Translate("- Check your connection and try again", translations) & vbNewLine & Translator.Translate("- Download updates manually at", translations) & " www.cardprinter-updates.example", MsgBoxStyle.Critical, Translator.Translate("Connection Failed", translations))
+                frmMain.showConnectionFailed()
                 frmMain.toggleControls(True)
                 RemoveHandler web.DownloadProgressChanged, AddressOf firmwareDownloadProgress
                 RemoveHandler web.DownloadDataCompleted, AddressOf firmwareDownloadComplete
